@@ -17,7 +17,6 @@ mysql -e "CREATE DATABASE IF NOT EXISTS inventory CHARACTER SET utf8mb4; CREATE 
     GRANT ALL ON inventory.* TO inventory@localhost"
 mysql inventory < src/schema.sql
 dotnet build src/App.vbproj -nologo -v q
-export MONO_IOMAP=all
 fastcgi-mono-server4 /applications=/:"$PWD/src" /socket=tcp:127.0.0.1:9000 > "$run/fastcgi.log" 2>&1 &
 echo $! >> "$run/pids"
 nginx -p "$run" -c "$PWD/nginx.conf" 2> "$run/nginx.log" &
