@@ -4,7 +4,7 @@ CREATE TABLE IF NOT EXISTS inventory (InventoryID INT PRIMARY KEY, InventoryName
 CREATE TABLE IF NOT EXISTS staffroleinventory (StaffRoleID INT, InventoryID INT, PRIMARY KEY (StaffRoleID, InventoryID));
 CREATE TABLE IF NOT EXISTS staffs (StaffID INT PRIMARY KEY, StaffFirstName VARCHAR(100), StaffLastName VARCHAR(100));
 CREATE TABLE IF NOT EXISTS province (ProvinceID INT, LangID INT, ProvinceName VARCHAR(100), PRIMARY KEY (ProvinceID, LangID));
-CREATE TABLE IF NOT EXISTS vendors (VendorID INT PRIMARY KEY, VendorCode VARCHAR(50), VendorName VARCHAR(200), VendorAddress2 VARCHAR(200), VendorCity VARCHAR(100),
+CREATE TABLE IF NOT EXISTS vendors (VendorID INT PRIMARY KEY, VendorCode VARCHAR(50), VendorName VARCHAR(200), VendorAddress1 VARCHAR(200), VendorAddress2 VARCHAR(200), VendorCity VARCHAR(100),
   ProvinceID INT NOT NULL DEFAULT 0, VendorZipCode VARCHAR(10), VendorTelephone VARCHAR(50), VendorFax VARCHAR(50), VendorTermOfPayment INT NOT NULL DEFAULT 1, VendorCreditDay INT NOT NULL DEFAULT 0);
 CREATE TABLE IF NOT EXISTS materials (MaterialID INT PRIMARY KEY, MaterialCode VARCHAR(50), MaterialName VARCHAR(200), UnitName VARCHAR(50));
 -- One row a document type and language: its name, and the report form that prints it ("" for the page's own forms).

@@ -26,7 +26,7 @@ Public Class ReportPageTests
         Dim expected As New Dictionary(Of String, String) From {
             {"DocumentTypeName", "Receive From Transfer"}, {"DocumentNumber", "RT-0001"}, {"DocumentRefNumber", "TR-0005"}, {"InvoiceRef", "INV-77"},
             {"DocumentNote", "Weekly stock(Document Status : Working)"}, {"VendorCode", "V007"}, {"VendorName", "Fresh Farm"},
-            {"VendorAddress1", "  12 Soi 5 Sukhumvit  Khlong Toei  Bangkok  10110"}, {"VendorTelephone", "02-555-0101"}, {"VendorFax", "02-555-0102"},
+            {"VendorAddress1", "Fresh Farm Building Floor 2  12 Soi 5 Sukhumvit  Khlong Toei  Bangkok  10110"}, {"VendorTelephone", "02-555-0101"}, {"VendorFax", "02-555-0102"},
             {"VendorTermOfPayment", "เครดิต"}, {"VendorCreditDay", "30"}, {"InventoryName", "Central Kitchen"}, {"ToInventoryName", "Branch Silom"},
             {"FromInventoryName", "Main Warehouse"}, {"DueDate", "30 November 2026"}, {"InsertBy", "Somchai  Dee"}, {"UpdateBy", "Malee  Suk"},
             {"ApproveBy", ""}, {"CancelBy", ""}, {"InsertDate", "2/11/2026 10:30:00"}, {"UpdateDate", "3/11/2026 08:05:09"}, {"ApproveDate", ""}, {"CancelDate", ""}}

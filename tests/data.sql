@@ -4,7 +4,7 @@ REPLACE INTO inventory VALUES (1, 'Central Kitchen', 1), (2, 'Branch Silom', 1),
 REPLACE INTO staffroleinventory VALUES (2, 1), (2, 2);
 REPLACE INTO staffs VALUES (2, 'Somchai', 'Dee'), (3, 'Malee', 'Suk');
 REPLACE INTO province VALUES (10, 1, 'Bangkok'), (10, 2, 'กรุงเทพฯ');
-REPLACE INTO vendors VALUES (7, 'V007', 'Fresh Farm', '12 Soi 5;Sukhumvit', 'Khlong Toei', 10, '10110', '02-555-0101', '02-555-0102', 2, 30);
+REPLACE INTO vendors VALUES (7, 'V007', 'Fresh Farm', 'Fresh Farm Building;Floor 2', '12 Soi 5;Sukhumvit', 'Khlong Toei', 10, '10110', '02-555-0101', '02-555-0102', 2, 30);
 REPLACE INTO materials VALUES (1, 'M001', 'Rice', 'kg'), (2, 'M002', 'Fish Sauce', 'bottle'), (3, 'M003', 'Sugar', 'kg');
 REPLACE INTO documenttype VALUES (25, 1, 'Receive From Transfer', ''), (25, 2, 'รับโอนสินค้า', ''), (26, 1, 'Receive With Form', 'CRReceiveFromTransferWithCost_Compare-EN.rpt');
 REPLACE INTO document VALUES

@@ -3,7 +3,7 @@ Imports POSMySQL.POSControl
 
 Namespace ClsWebInventory
     Public Class Vendor_Data
-        Public VendorCode, VendorName, VendorAddress2, VendorCity, VendorProvinceName, VendorZipCode, VendorTelephone, VendorFax As String
+        Public VendorCode, VendorName, VendorAddress1, VendorAddress2, VendorCity, VendorProvinceName, VendorZipCode, VendorTelephone, VendorFax As String
         Public VendorTermOfPayment, VendorCreditDay As Integer
     End Class
 
@@ -56,7 +56,7 @@ Namespace ClsWebInventory
             Dim row As DataRow = FirstRow(objDB, objCnn, "Vendor", resultText, "SELECT v.*, p.ProvinceName FROM vendors v LEFT JOIN province p ON p.ProvinceID=v.ProvinceID AND p.LangID=@p1 WHERE v.VendorID=@p0", vendorID, langID)
             If row Is Nothing Then Return False
             venData = New Vendor_Data With {.VendorCode = row("VendorCode").ToString, .VendorName = row("VendorName").ToString,
-                .VendorAddress2 = row("VendorAddress2").ToString, .VendorCity = row("VendorCity").ToString, .VendorProvinceName = row("ProvinceName").ToString,
+                .VendorAddress1 = row("VendorAddress1").ToString, .VendorAddress2 = row("VendorAddress2").ToString, .VendorCity = row("VendorCity").ToString, .VendorProvinceName = row("ProvinceName").ToString,
                 .VendorZipCode = row("VendorZipCode").ToString, .VendorTelephone = row("VendorTelephone").ToString, .VendorFax = row("VendorFax").ToString,
                 .VendorTermOfPayment = CInt(row("VendorTermOfPayment")), .VendorCreditDay = CInt(row("VendorCreditDay"))}
             Return True

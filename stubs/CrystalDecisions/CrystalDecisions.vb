@@ -9,6 +9,7 @@ End Namespace
 
 Namespace CrystalDecisions.CrystalReports.Engine
     Public Class ReportDocument
+        Inherits System.ComponentModel.Component
         Private formPath As String
         Private data As DataSet
 
@@ -27,6 +28,11 @@ Namespace CrystalDecisions.CrystalReports.Engine
             response.Flush()
             response.SuppressContent = True
             System.Web.HttpContext.Current.ApplicationInstance.CompleteRequest()
+        End Sub
+
+        Public Sub Close()
+            formPath = Nothing
+            data = Nothing
         End Sub
     End Class
 End Namespace

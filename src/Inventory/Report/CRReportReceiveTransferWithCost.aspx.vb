@@ -67,11 +67,16 @@ Partial Class Inventory_Report_CRReportReceiveTransferWithCost
             If Me.LoadNewDocument(Request.QueryString("DocumentShopID"), Request.QueryString("DocumentID"), 0, 0, resultText) Then
                 Dim ds As DataSet = GenarateDataset()
                 Dim crDoc As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-                CrReport.Visible = False
-                crPath = SetCrystalReporPrintFileName()
-                crDoc.Load(crPath)
-                crDoc.SetDataSource(ds)
-                crDoc.ExportToHttpResponse(ExportFormatType.PortableDocFormat, Response, False, "Document")
+                Try
+                    CrReport.Visible = False
+                    crPath = SetCrystalReporPrintFileName()
+                    crDoc.Load(crPath)
+                    crDoc.SetDataSource(ds)
+                    crDoc.ExportToHttpResponse(ExportFormatType.PortableDocFormat, Response, False, "Document")
+                Finally
+                    crDoc.Close()
+                    crDoc.Dispose()
+                End Try
             End If
         Catch ex As Exception
             Response.Write(ex.ToString)
@@ -211,6 +216,7 @@ Partial Class Inventory_Report_CRReportReceiveTransferWithCost
             rowHeader("VendorCode") = venData.VendorCode
 
             rowHeader("VendorName") = venData.VendorName
+            strVenAddress = venData.VendorAddress1.Replace(";", " ")
             strVenAddress = strVenAddress & "  " & venData.VendorAddress2.Replace(";", " ")
             strVenAddress = strVenAddress & "  " & venData.VendorCity.Replace(";", " ")
             strVenAddress = strVenAddress & "  " & venData.VendorProvinceName.Replace(";", " ")
