@@ -135,7 +135,6 @@ Partial Class Inventory_Report_CRReportReceiveTransferWithCost
         Dim dtDocSum As New DataTable
         Dim rowDocSum As DataRow
         Dim dtCompany As New DataTable
-        Dim venAddress As String = ""
         Dim strVenAddress As String = ""
 
         dtHeader.Clear()
